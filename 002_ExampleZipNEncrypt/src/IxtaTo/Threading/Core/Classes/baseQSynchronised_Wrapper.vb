@@ -1,0 +1,49 @@
+Namespace IxtaTo.Threading.Core.Classes
+
+    ''' <summary>
+    ''' Synchronised view over an existing queue, adding priority, direction and a capacity limit.
+    ''' </summary>
+    Friend Class baseQSynchronised_Wrapper
+        Inherits baseQ_Wrapper
+        Private _Direction As Q_Direction
+        Private _Capacity As Integer
+        Private _Priority As Q_Priority
+
+        Friend Overrides ReadOnly Property Count() As Integer
+            Get
+                SyncLock _q.SyncRoot
+                    Count = _q.Count
+                End SyncLock
+            End Get
+        End Property
+
+        Friend Sub New(ByRef Q As Queue, ByVal IdKey As String, ByVal Priority As Q_Priority, _
+                       ByVal Direction As Q_Direction, ByVal Capacity As Integer)
+            MyBase.New(IdKey)
+            _Priority = Priority
+
+            _q = Queue.Synchronized(Q)
+
+            _Capacity = Capacity
+
+            _Direction = Direction
+        End Sub
+
+        Friend Overrides Function Enqueue(ByVal obj As IisQItem) As Boolean
+            Enqueue = False
+
+            ' A capacity of -1 means unbounded. The test uses <=, so with capacity 5 an item is
+            ' still accepted at Count 5, giving 6 items.
+            If _Capacity = -1 Or _q.Count <= _Capacity Then
+                Enqueue = True
+
+                SyncLock _q.SyncRoot
+                    _q.Enqueue(obj)
+                End SyncLock
+            Else
+                ' Over capacity this throws rather than returning False.
+                Throw New Exception("Capacity is curently exceeded - data is not enqueued")
+            End If
+        End Function
+    End Class
+End Namespace
