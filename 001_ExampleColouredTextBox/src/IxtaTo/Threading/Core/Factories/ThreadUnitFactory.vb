@@ -20,6 +20,20 @@ Namespace IxtaTo.Threading.Core.Factories
                 Return _colThreadUnits.Count
             End Get
         End Property
+        ' Builds task, worker and thread under IdKey and returns the unit unstarted, so the caller
+        ' can add its queues before Start. A unit under IdKey that has ended is replaced; a live one
+        ' is refused by the Collection as a duplicate key.
+        Friend Function CreateThreadUnit(ByVal IdKey As String, ByVal FullyQualifiedTaskClassName As String, ByVal GuiControl As Windows.Forms.Control) As baseThreadUnit
+            If _colThreadUnits.Contains(IdKey) Then
+                If Not threadUnit(IdKey).IsAlive Then _colThreadUnits.Remove(IdKey)
+            End If
+            Dim thisThreadWorker As New baseThreadWorker(IdKey)
+            thisThreadWorker.Task = ThreadTaskFactory.CreateTask(FullyQualifiedTaskClassName)
+            thisThreadWorker.TaskGuiControl = GuiControl
+            Dim thisThreadUnit As New baseThreadUnit(New System.Threading.Thread(AddressOf thisThreadWorker.ProcessInputs), thisThreadWorker, IdKey)
+            _colThreadUnits.Add(thisThreadUnit, thisThreadUnit.IdKey)
+            Return thisThreadUnit
+        End Function
         ' Coupled Methods
         Friend Sub abortAllThreadUnits(ByVal bStopCleanly As Boolean)
             If bStopCleanly Then

@@ -1,0 +1,37 @@
+''' <summary>
+''' A form whose message loop runs on its own thread, as the programs' GUI thread does, so that the
+''' tasks' Invoke calls are served while a test waits on its own thread.
+''' </summary>
+Friend Module GuiHost
+    Private _form As Form
+
+    Friend Function Host(Of T As Control)(ByVal ctrl As T) As T
+        If _form Is Nothing Then
+            Dim ready As New Threading.ManualResetEvent(False)
+            Dim loopThread As New Threading.Thread(
+                Sub()
+                    _form = New Form
+                    AddHandler _form.Shown, Sub() ready.Set()
+                    Application.Run(_form)
+                End Sub)
+            loopThread.IsBackground = True
+            loopThread.Start()
+            ready.WaitOne()
+        End If
+        _form.Invoke(Sub() _form.Controls.Add(ctrl))
+        Return ctrl
+    End Function
+
+    Friend Function OnGui(Of R)(ByVal read As Func(Of R)) As R
+        Return CType(_form.Invoke(read), R)
+    End Function
+
+    ''' <summary>Waits up to the given seconds for the condition; returns its last value.</summary>
+    Friend Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > until
+            Threading.Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+End Module
