@@ -4,26 +4,45 @@
 ''' </summary>
 Friend Module GuiHost
     Private _form As Form
+    Private ReadOnly _lock As New Object
 
     Friend Function Host(Of T As Control)(ByVal ctrl As T) As T
-        If _form Is Nothing Then
-            Dim ready As New Threading.ManualResetEvent(False)
-            Dim loopThread As New Threading.Thread(
-                Sub()
-                    _form = New Form
-                    AddHandler _form.Shown, Sub() ready.Set()
-                    Application.Run(_form)
-                End Sub)
-            loopThread.IsBackground = True
-            loopThread.Start()
-            ready.WaitOne()
-        End If
+        SyncLock _lock
+            If _form Is Nothing Then Start()
+        End SyncLock
         _form.Invoke(Sub() _form.Controls.Add(ctrl))
         Return ctrl
     End Function
 
+    Private Sub Start()
+        Dim ready As New Threading.ManualResetEvent(False)
+        Dim loopThread As New Threading.Thread(
+            Sub()
+                _form = New Form
+                AddHandler _form.Shown, Sub() ready.Set()
+                Application.Run(_form)
+            End Sub)
+        loopThread.IsBackground = True
+        loopThread.Start()
+        ready.WaitOne()
+    End Sub
+
     Friend Function OnGui(Of R)(ByVal read As Func(Of R)) As R
         Return CType(_form.Invoke(read), R)
+    End Function
+
+    Friend Sub OnGui(ByVal act As Action)
+        _form.Invoke(act)
+    End Sub
+
+    ''' <summary>Creates and shows one of the programs' forms on the GUI thread.</summary>
+    Friend Function ShowForm(Of F As {Form, New})() As F
+        Host(New Label)
+        Return OnGui(Function()
+                         Dim shown As New F
+                         shown.Show()
+                         Return shown
+                     End Function)
     End Function
 
     ''' <summary>Waits up to the given seconds for the condition; returns its last value.</summary>

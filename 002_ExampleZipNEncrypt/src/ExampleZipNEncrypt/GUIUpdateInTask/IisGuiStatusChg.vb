@@ -6,5 +6,6 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
     ''' </summary>
     Interface IisGuiStatusChg
         Sub UpdateControl(ByRef GuiControl As Control)
+        ReadOnly Property GUIControlKey() As String
     End Interface
 End Namespace

@@ -9,7 +9,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
 
         Protected _Key As String
 
-        Friend ReadOnly Property GUIControlKey() As String
+        Friend ReadOnly Property GUIControlKey() As String Implements IisGuiStatusChg.GUIControlKey
             Get
                 Return _Key
 

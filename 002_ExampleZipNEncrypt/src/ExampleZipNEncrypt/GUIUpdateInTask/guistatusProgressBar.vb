@@ -11,7 +11,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
 
         Protected _Key As String
 
-        Friend ReadOnly Property GUIControlKey() As String
+        Friend ReadOnly Property GUIControlKey() As String Implements IisGuiStatusChg.GUIControlKey
             Get
                 Return _Key
 

@@ -17,7 +17,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
         ' overall "Visual Studio IntelliSense Feature" as top-level parent 
         ' functions - as so these comments will appear in 
         ' such "Intellisense (R)" comments
-        Friend ReadOnly Property GUIControlKey() As String
+        Friend ReadOnly Property GUIControlKey() As String Implements IisGuiStatusChg.GUIControlKey
             Get
                 Return _Key
 

@@ -15,7 +15,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
         Dim _bCopiedGui As Boolean = False
 
 
-        Friend Sub New()
+        Public Sub New()
             MyBase.New()
             ' Nothing to yet contruct in this class (yet)
         End Sub

@@ -32,9 +32,9 @@ Namespace IxtaTo.Threading.Core.Classes
         Friend Overrides Function Enqueue(ByVal obj As IisQItem) As Boolean
             Enqueue = False
 
-            ' A capacity of -1 means unbounded. The test uses <=, so with capacity 5 an item is
-            ' still accepted at Count 5, giving 6 items.
-            If _Capacity = -1 Or _q.Count <= _Capacity Then
+            ' A capacity of -1 means unbounded. Otherwise an item is accepted only while Count is
+            ' below Capacity, so a queue of capacity 5 holds at most 5 items.
+            If _Capacity = -1 Or _q.Count < _Capacity Then
                 Enqueue = True
 
                 SyncLock _q.SyncRoot

@@ -25,9 +25,9 @@ Namespace IxtaTo.Threading.Core.Factories
         End Sub
 
         Default Friend ReadOnly Property _
-        Q(ByVal idKey As String) As Classes.baseQ_Wrapper
+        Item(ByVal idKey As String) As Classes.baseQ_Wrapper
             Get
-                Q = DirectCast(_colQ(idKey), Classes.baseQ_Wrapper)
+                Item = DirectCast(_colQ(idKey), Classes.baseQ_Wrapper)
             End Get
         End Property
 
@@ -35,9 +35,9 @@ Namespace IxtaTo.Threading.Core.Factories
         ''' The index is 1-based, as in the Visual Basic Collection.
         ''' </summary>
         Default Friend ReadOnly Property _
-        Q(ByVal iIndex As Integer) As Classes.baseQ_Wrapper
+        Item(ByVal iIndex As Integer) As Classes.baseQ_Wrapper
             Get
-                Q = DirectCast(_colQ(iIndex), Classes.baseQ_Wrapper)
+                Item = DirectCast(_colQ(iIndex), Classes.baseQ_Wrapper)
             End Get
         End Property
 

@@ -31,6 +31,33 @@ Namespace IxtaTo.Threading.Core.Factories
         End Sub
 
         ''' <summary>
+        ''' Builds task, worker and thread under IdKey and returns the unit unstarted, so the caller
+        ''' can add its queues before Start. A unit under IdKey that has ended is replaced; a live
+        ''' one is refused by the collection as a duplicate key.
+        ''' </summary>
+        Friend Function CreateThreadUnit(ByVal IdKey As String, _
+                                         ByVal FullyQualifiedTaskClassName As String, _
+                                         ByVal GuiControl As System.Windows.Forms.Control) As Classes.baseThreadUnit
+            Dim objWorker As Classes.baseThreadWorker
+            Dim objItem As Classes.baseThreadUnit
+
+            If _colThreadUnits.Contains(IdKey) Then
+                If Not ThreadUnit(IdKey).IsAlive Then
+                    _colThreadUnits.Remove(IdKey)
+                End If
+            End If
+
+            objWorker = New Classes.baseThreadWorker(IdKey)
+            objWorker.Task = ThreadTaskFactory.CreateTask(FullyQualifiedTaskClassName)
+            objWorker.TaskGuiControl = GuiControl
+
+            objItem = New Classes.baseThreadUnit(New System.Threading.Thread(AddressOf objWorker.ProcessInputs), objWorker, IdKey)
+            _colThreadUnits.Add(objItem, objItem.IdKey)
+
+            CreateThreadUnit = objItem
+        End Function
+
+        ''' <summary>
         ''' A clean stop queues an abort in each live unit, then checks every 200 ms until all have
         ''' ended or 21 checks have passed, about 4.2 seconds. At least one 200 ms wait always
         ''' happens.
