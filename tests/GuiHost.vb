@@ -1,3 +1,6 @@
+' The library's task factory keeps its assemblies in one shared collection, so tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A form whose message loop runs on its own thread, as the programs' GUI thread does, so that the
 ''' tasks' Invoke calls are served while a test waits on its own thread.

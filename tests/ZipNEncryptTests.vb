@@ -21,7 +21,12 @@ Friend Module ZipNEncryptFiles
         Return src
     End Function
 
-    Friend Function Lines(ByVal list As ListBox, ByVal start As String) As Integer
+    Friend Function Find(ByVal form As Form, ByVal name As String) As Control
+        Return form.Controls.Find(name, True).Single
+    End Function
+
+    Friend Function Lines(ByVal form As Form, ByVal start As String) As Integer
+        Dim list As ListBox = CType(Find(form, "ListBox1"), ListBox)
         Return OnGui(Function() list.Items.Cast(Of Object).Count(Function(o) o.ToString.StartsWith(start)))
     End Function
 
@@ -47,59 +52,76 @@ Friend Module ZipNEncryptFiles
 End Module
 
 ''' <summary>
-''' Jobs 4-5 of 002 through FrmMain's own Start button, and the rules its tasks and library keep.
+''' Jobs 4-5 and 7-8: the Start button of either zip and encrypt form, and the Stop button's steps.
 ''' </summary>
-Public Class ZipNEncryptTests
+Public MustInherit Class ZipNEncryptFormTests(Of F As {Form, New})
     Public Sub New()
-        ThreadTaskFactory.addAssembly("App")
+        ThreadTaskFactory.addAssembly(GetType(F).Assembly.GetName.Name)
     End Sub
 
-    Private Shared Function Field(ByVal form As FrmMain, ByVal name As String) As FieldInfo
-        Return GetType(FrmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    Private Shared Function Field(ByVal name As String) As FieldInfo
+        Return GetType(F).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 
-    Private Shared Sub Start(ByVal form As FrmMain, ByVal src As String, ByVal trg As String)
+    Private Shared Sub Start(ByVal form As F, ByVal src As String, ByVal trg As String)
         OnGui(Sub()
-                  form.txtPath.Text = src
-                  form.txtTrgPath.Text = trg
-                  form.cbIncSubDir.Checked = True
-                  form.btnZipExampleBegin.PerformClick()
+                  Find(form, "txtPath").Text = src
+                  Find(form, "txtTrgPath").Text = trg
+                  CType(Find(form, "cbIncSubDir"), CheckBox).Checked = True
+                  CType(Find(form, "btnZipExampleBegin"), Button).PerformClick()
               End Sub)
     End Sub
 
-    <Fact>
-    Public Sub StartZipsAndEncryptsEveryFileIntoTheMirroredTarget()
-        Dim form As FrmMain = ShowForm(Of FrmMain)()
-        Dim src As String = MakeSource()
-        Start(form, src, src & ".out")
+    Private Shared Function Phrase(ByVal form As F) As String
+        Return OnGui(Function() Find(form, "txtPassword").Text)
+    End Function
 
-        Assert.True(WaitFor(Function() Lines(form.ListBox1, "Encryption Complete") = 3))
-        AssertZippedAndEncrypted(src, src & ".out", form.txtPassword.Text)
-        Assert.Equal(3, Lines(form.ListBox1, "Zipping Complete"))
-        CType(Field(form, "facThreadUnit").GetValue(form), ThreadUnitFactory).abortAllThreadUnits(True)
+    <Fact>
+    Public Sub StartZipsAndEncryptsEveryFileIntoTheMirroredTargetAndAgainQueuesAnother()
+        Dim form As F = ShowForm(Of F)()
+        Dim src As String = MakeSource()
+        Start(form, src, src & ".1")
+        Start(form, src, src & ".2")
+
+        Assert.True(WaitFor(Function() Lines(form, "Encryption Complete") = 6))
+        AssertZippedAndEncrypted(src, src & ".1", Phrase(form))
+        AssertZippedAndEncrypted(src, src & ".2", Phrase(form))
+        Assert.Equal(6, Lines(form, "Zipping Complete"))
+        Assert.True(WaitFor(Function() OnGui(Function() Find(form, "txtEncrypt").Text).EndsWith("*COMPLETED* ")))
+        Assert.EndsWith("*COMPLETED* ", OnGui(Function() Find(form, "txtZip").Text))
+        Assert.StartsWith("The directory currently being examined", OnGui(Function() Find(form, "txtStatus").Text))
+        CType(Field("facThreadUnit").GetValue(form), ThreadUnitFactory).abortAllThreadUnits(True)
     End Sub
 
     <Fact>
     Public Sub StopEndsEveryUnitAndALaterStartBuildsThemAgain()
-        Dim form As FrmMain = ShowForm(Of FrmMain)()
-        Dim facThreadUnit As ThreadUnitFactory = CType(Field(form, "facThreadUnit").GetValue(form), ThreadUnitFactory)
+        Dim form As F = ShowForm(Of F)()
+        Dim facThreadUnit As ThreadUnitFactory = CType(Field("facThreadUnit").GetValue(form), ThreadUnitFactory)
         Dim src As String = MakeSource()
         Start(form, src, src & ".1")
-        Assert.True(WaitFor(Function() Lines(form.ListBox1, "Encryption Complete") = 3))
-        Assert.Throws(Of ArgumentException)(Function() facThreadUnit.CreateThreadUnit("ZipFiles", "ExampleZipNEncrypt.GUIUpdateInTask.taskZipFile", Nothing))
+        Assert.True(WaitFor(Function() Lines(form, "Encryption Complete") = 3))
+        Dim zipTask As String = facThreadUnit("ZipFiles")._ThreadWorker.Task.GetType.FullName
+        Assert.Throws(Of ArgumentException)(Function() facThreadUnit.CreateThreadUnit("ZipFiles", zipTask, Nothing))
 
         ' What the Stop button does before its message box.
         facThreadUnit.abortAllThreadUnits(True)
         Assert.False(facThreadUnit.IsAnyAlive)
         facThreadUnit.Finish()
-        CType(Field(form, "facQ").GetValue(form), QFactory).Clear()
-        Field(form, "bThreadUnitsOn").SetValue(form, False)
+        CType(Field("facQ").GetValue(form), QFactory).Clear()
+        Field("bThreadUnitsOn").SetValue(form, False)
 
         Start(form, src, src & ".2")
-        Assert.True(WaitFor(Function() Lines(form.ListBox1, "Encryption Complete") = 6))
-        AssertZippedAndEncrypted(src, src & ".2", form.txtPassword.Text)
+        Assert.True(WaitFor(Function() Lines(form, "Encryption Complete") = 6))
+        AssertZippedAndEncrypted(src, src & ".2", Phrase(form))
         facThreadUnit.abortAllThreadUnits(True)
     End Sub
+End Class
+
+''' <summary>
+''' 002, whose tasks update the controls themselves, and the rules its tasks and library keep.
+''' </summary>
+Public Class ZipNEncryptInTaskTests
+    Inherits ZipNEncryptFormTests(Of FrmMain)
 
     <Fact>
     Public Sub TasksRefuseItemsTheyCannotHandle()
@@ -118,5 +140,18 @@ Public Class ZipNEncryptTests
 
         Assert.Throws(Of Exception)(Function() q.Enqueue(New dataEncryptionKey("3")))
         Assert.Equal(2, q.Count)
+    End Sub
+End Class
+
+''' <summary>
+''' 003, whose tasks send their GUI updates through a queue per control.
+''' </summary>
+Public Class ZipNEncryptViaQueuesTests
+    Inherits ZipNEncryptFormTests(Of ExampleZipNEncrypt.GUIUpdateViaQueues.FrmMain)
+
+    <Fact>
+    Public Sub TaskUpdateGuiRefusesAnItemThatIsNoGuiStatus()
+        Dim key As IisQItem = New dataEncryptionKey("a phrase")
+        Assert.Throws(Of ArgumentException)(Sub() Call New ExampleZipNEncrypt.GUIUpdateViaQueues.taskUpdateGui().Perform(key))
     End Sub
 End Class

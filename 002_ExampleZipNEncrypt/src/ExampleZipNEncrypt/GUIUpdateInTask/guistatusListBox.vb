@@ -3,6 +3,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
     ' Sub-class Q-Item which represents the information sent back to the user interface
     Friend Class guistatusListBox
         Implements IisGuiStatusChg
+        Implements IisQItem
         ' Set up required variables
         Protected _Obj As Object
 
@@ -35,6 +36,19 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
             End With
 
         End Sub
+
+        Public Function QItemType() As Q_ItemType Implements IisQItem.QItemType
+            Return Q_ItemType.Data
+        End Function
+
+        Public Function QItemSubType() As String Implements IisQItem.QItemSubType
+            Return "guistatusListBox"
+        End Function
+
+        ' A new instance with the same values, for each GUI queue that receives it
+        Public Function Clone() As Object Implements IisQItem.Clone
+            Return New guistatusListBox(_Obj, _Key)
+        End Function
 
     End Class
 

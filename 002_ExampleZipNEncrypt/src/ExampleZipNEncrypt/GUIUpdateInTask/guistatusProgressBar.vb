@@ -3,6 +3,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
     ' Sub-class Q-Item which represents the information sent back to the user interface
     Friend Class guistatusProgressBar
         Implements IisGuiStatusChg
+        Implements IisQItem
         ' Set up required variables
         Protected _Max As Long
         Protected _Min As Long
@@ -81,6 +82,19 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
             End With
         End Sub
 
+
+        Public Function QItemType() As Q_ItemType Implements IisQItem.QItemType
+            Return Q_ItemType.Data
+        End Function
+
+        Public Function QItemSubType() As String Implements IisQItem.QItemSubType
+            Return "guistatusProgressBar"
+        End Function
+
+        ' A new instance with the same values, for each GUI queue that receives it
+        Public Function Clone() As Object Implements IisQItem.Clone
+            Return New guistatusProgressBar(_Val, _Key, _bReset, _Max, _Min)
+        End Function
 
     End Class
 

@@ -8,6 +8,7 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
     ''' </summary>
     Friend Class guistatusTextBox
         Implements IisGuiStatusChg
+        Implements IisQItem
 
         ' Required Variables
         Protected _Caption As String
@@ -45,6 +46,19 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
             DirectCast(GuiControl, TextBox).Text = _Caption
 
         End Sub
+
+        Public Function QItemType() As Q_ItemType Implements IisQItem.QItemType
+            Return Q_ItemType.Data
+        End Function
+
+        Public Function QItemSubType() As String Implements IisQItem.QItemSubType
+            Return "guistatusTextBox"
+        End Function
+
+        ' A new instance with the same values, for each GUI queue that receives it
+        Public Function Clone() As Object Implements IisQItem.Clone
+            Return New guistatusTextBox(_Caption, _Key)
+        End Function
 
     End Class
 
