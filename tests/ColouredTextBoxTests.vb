@@ -16,7 +16,8 @@ Public Class ColouredTextBoxTests
         Dim facQ As New QFactory
         Dim box As TextBox = GuiHost.Host(New TextBox)
         Dim seen As New List(Of Color)
-        AddHandler box.BackColorChanged, Sub() seen.Add(box.BackColor)
+        ' A colour set off the GUI thread is recorded as Empty, which the sequence below refuses.
+        AddHandler box.BackColorChanged, Sub() seen.Add(If(box.InvokeRequired, Color.Empty, box.BackColor))
 
         facQ.Add(New baseQ_Wrapper("ColourQ"), "")
         Dim unit As baseThreadUnit = facThreadUnit.CreateThreadUnit("taskColour1", "ExampleColouredTextBox.exampleClasses.taskColour", box)

@@ -133,6 +133,35 @@ Public Class ZipNEncryptInTaskTests
     End Sub
 
     <Fact>
+    Public Sub WorkerDrainsHighQueuesBeforeLowOnesAndStopsOnTheAbortBehindThem()
+        Dim list As ListBox = GuiHost.Host(New ListBox)
+        Dim worker As New baseThreadWorker
+        worker.Task = New taskUpdateGui
+        worker.TaskGuiControl = list
+        Dim high As New baseQ_Wrapper("H"), low As New baseQ_Wrapper("L")
+        worker.addQ(high, Q_Priority.High, Q_Direction.InBound, -1)
+        worker.addQ(low, Q_Priority.Low, Q_Direction.InBound, -1)
+        For Each text As String In {"l1", "l2"}
+            low.Enqueue(New guistatusListBox(text, "sharedListBox"))
+        Next
+        For Each text As String In {"h1", "h2"}
+            high.Enqueue(New guistatusListBox(text, "sharedListBox"))
+        Next
+        low.Enqueue(New qItem_AbortThreadCommand)
+
+        worker.ProcessInputs()
+        ' The newest line is at the top of the list.
+        Assert.Equal({"l2", "l1", "h2", "h1"}, OnGui(Function() list.Items.Cast(Of String).ToArray))
+
+        high.Enqueue(New guistatusListBox("h3", "sharedListBox"))
+        low.Enqueue(New guistatusListBox("l3", "sharedListBox"))
+        worker.IssueAbortRequest()
+        worker.ProcessInputs()
+        Assert.Equal("h3", OnGui(Function() list.Items(0)))
+        Assert.Equal(1, low.Count)
+    End Sub
+
+    <Fact>
     Public Sub SynchronisedWrapperRefusesAnItemPastItsCapacity()
         Dim q As baseQ_Wrapper = New baseQ_Wrapper("Q").getSynchronisedWrapper(Q_Direction.InBound, Q_Priority.Low, 2)
         q.Enqueue(New dataEncryptionKey("1"))
