@@ -1,5 +1,3 @@
-Imports IxtaTo.Threading.Core.Classes
-
 ''' <summary>
 ''' The queue FrmMain wires to the taskUpdateGui unit of each control, by the control key that the
 ''' zip, encrypt and identify tasks give their GUI status items.
