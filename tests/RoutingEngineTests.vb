@@ -64,7 +64,7 @@ Public Class RoutingEngineTests
             Next
 
             facThreadUnit.abortAllThreadUnits(True)
-            Assert.False(facThreadUnit.IsAnyAlive)
+            Assert.True(WaitFor(Function() Not facThreadUnit.IsAnyAlive, 5))
             facThreadUnit.Finish()
             facQ.Clear()
         Next

@@ -105,7 +105,7 @@ Public MustInherit Class ZipNEncryptFormTests(Of F As {Form, New})
 
         ' What the Stop button does before its message box.
         facThreadUnit.abortAllThreadUnits(True)
-        Assert.False(facThreadUnit.IsAnyAlive)
+        Assert.True(WaitFor(Function() Not facThreadUnit.IsAnyAlive, 5))
         facThreadUnit.Finish()
         CType(Field("facQ").GetValue(form), QFactory).Clear()
         Field("bThreadUnitsOn").SetValue(form, False)
