@@ -7,17 +7,15 @@
 ''' </summary>
 Friend Module GuiHost
     Private _form As Form
-    Private ReadOnly _lock As New Object
 
     Friend Function Host(Of T As Control)(ByVal ctrl As T) As T
-        SyncLock _lock
-            If _form Is Nothing Then Start()
-        End SyncLock
+        Start()
         _form.Invoke(Sub() _form.Controls.Add(ctrl))
         Return ctrl
     End Function
 
     Private Sub Start()
+        If _form IsNot Nothing Then Return
         Dim ready As New Threading.ManualResetEvent(False)
         Dim loopThread As New Threading.Thread(
             Sub()
@@ -40,7 +38,7 @@ Friend Module GuiHost
 
     ''' <summary>Creates and shows one of the programs' forms on the GUI thread.</summary>
     Friend Function ShowForm(Of F As {Form, New})() As F
-        Host(New Label)
+        Start()
         Return OnGui(Function()
                          Dim shown As New F
                          shown.Show()
