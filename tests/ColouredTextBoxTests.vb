@@ -32,6 +32,16 @@ Public Class ColouredTextBoxTests
         Assert.False(unit.IsAlive)
         Assert.Equal({Color.Red, Color.Green, Color.Blue, Color.Red}, OnGui(Function() seen.Take(4).ToArray()))
     End Sub
+
+    <Fact>
+    Public Sub GuiThreadCanReadTheControlWhileTheTaskWaitsToColourIt()
+        Dim box As TextBox = GuiHost.Host(New TextBox)
+        Dim task As New taskColour
+        task.GuiControl = box
+
+        Assert.True(UpdatesWhileGuiReads(Function() task.GuiControl, Sub() task.PerformGuiUpdate(Color.Green)))
+        Assert.Equal(Color.Green, OnGui(Function() box.BackColor))
+    End Sub
 End Class
 
 ''' <summary>

@@ -46,6 +46,23 @@ Friend Module GuiHost
                      End Function)
     End Function
 
+    ''' <summary>
+    ''' Runs update on a worker thread while the GUI thread, busy for a moment, then calls read, as
+    ''' when it reads or sets a task's GuiControl. True when the worker ends within five seconds; a
+    ''' worker still waiting then is aborted, which frees the GUI thread again.
+    ''' </summary>
+    Friend Function UpdatesWhileGuiReads(ByVal read As Func(Of Object), ByVal update As Action) As Boolean
+        _form.BeginInvoke(Function()
+                              Threading.Thread.Sleep(300)
+                              Return read()
+                          End Function)
+        Dim worker As New Threading.Thread(Sub() update())
+        worker.Start()
+        If worker.Join(5000) Then Return True
+        worker.Abort()
+        Return False
+    End Function
+
     ''' <summary>Waits up to the given seconds for the condition; returns its last value.</summary>
     Friend Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean
         Dim until As Date = Now.AddSeconds(seconds)

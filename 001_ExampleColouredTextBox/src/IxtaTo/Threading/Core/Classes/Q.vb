@@ -64,6 +64,7 @@ Namespace IxtaTo.Threading.Core.Classes
                 _q.Enqueue(obj)
 
             End SyncLock
+            Return True
         End Function
 
         ''' <summary>
@@ -107,17 +108,18 @@ Namespace IxtaTo.Threading.Core.Classes
             Dim _blnEnqueued As Boolean = False
             ' -1 means no limit. Otherwise an item is accepted only while Count is below Capacity;
             ' with Capacity 100, the item arriving at Count 99 is accepted and the next is
-            ' refused.
-            If _Capacity = -1 Or _q.Count < _Capacity Then
-                _blnEnqueued = True
-                SyncLock _q.SyncRoot
+            ' refused. Count is checked under the lock that the enqueue takes, so two producers
+            ' cannot both take the last place.
+            SyncLock _q.SyncRoot
+                If _Capacity = -1 Or _q.Count < _Capacity Then
+                    _blnEnqueued = True
                     _q.Enqueue(obj)
-                End SyncLock
-            Else
-                ' A full queue raises here instead of returning False, so a value that is returned
-                ' is always True.
-                Throw New Exception("Capacity is curently exceeded - data is not enqueued")
-            End If
+                Else
+                    ' A full queue raises here instead of returning False, so a value that is
+                    ' returned is always True.
+                    Throw New Exception("Capacity is curently exceeded - data is not enqueued")
+                End If
+            End SyncLock
             Return _blnEnqueued
         End Function
 

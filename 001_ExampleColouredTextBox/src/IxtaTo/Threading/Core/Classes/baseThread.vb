@@ -420,21 +420,20 @@ Namespace IxtaTo.Threading.Core.Classes
         Friend Overridable Sub PerformGuiUpdate(ByVal GUIUpdObj As Object)
             ' For use when the OwningForm of the GuiControl Property is known as a reference
             ' from the task or QItem
-            If _GuiControl Is Nothing Then
+            ' The control is read once under objLock, which is not held while Invoke blocks until
+            ' UpdateGui has run on the GUI thread, so the GUI thread can use GuiControl meanwhile.
+            Dim objControl As Windows.Forms.Control = GuiControl
+            If objControl Is Nothing Then
                 ' Optionally log that a gui update has attempted to be performed
                 ' when no Gui Control has been set 
             Else
                 ' Marshalling data back to the Gui thread
-                SyncLock (Me.objLock)
-                    ' objLock stays held while Invoke blocks until UpdateGui has run on the GUI
-                    ' thread, and the GuiControl getter and setter take the same lock.
-                    If _GuiControl.InvokeRequired Then
-                        Dim GuiUpdate As New GUIUpdate(AddressOf UpdateGui)
-                        _GuiControl.Invoke(GuiUpdate, New Object() {GUIUpdObj})
-                    Else
-                        UpdateGui(GUIUpdObj)
-                    End If
-                End SyncLock
+                If objControl.InvokeRequired Then
+                    Dim GuiUpdate As New GUIUpdate(AddressOf UpdateGui)
+                    objControl.Invoke(GuiUpdate, New Object() {GUIUpdObj})
+                Else
+                    UpdateGui(GUIUpdObj)
+                End If
             End If
         End Sub
         Protected Delegate Sub GUIUpdate(ByVal Update As Object)
