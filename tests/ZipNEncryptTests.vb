@@ -162,6 +162,16 @@ Public Class ZipNEncryptInTaskTests
     End Sub
 
     <Fact>
+    Public Sub GuiThreadCanReadTheControlWhileATaskWaitsToUpdateIt()
+        Dim box As TextBox = GuiHost.Host(New TextBox)
+        Dim task As New taskUpdateGui
+        task.GuiControl = box
+
+        Assert.True(UpdatesWhileGuiReads(Function() task.GuiControl, Sub() task.PerformGuiUpdate(New guistatusTextBox("updated", "zipTextBox"))))
+        Assert.Equal("updated", OnGui(Function() box.Text))
+    End Sub
+
+    <Fact>
     Public Sub SynchronisedWrapperRefusesAnItemPastItsCapacity()
         Dim q As baseQ_Wrapper = New baseQ_Wrapper("Q").getSynchronisedWrapper(Q_Direction.InBound, Q_Priority.Low, 2)
         q.Enqueue(New dataEncryptionKey("1"))

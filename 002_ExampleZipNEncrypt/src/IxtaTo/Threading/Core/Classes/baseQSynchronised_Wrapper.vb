@@ -33,17 +33,18 @@ Namespace IxtaTo.Threading.Core.Classes
             Enqueue = False
 
             ' A capacity of -1 means unbounded. Otherwise an item is accepted only while Count is
-            ' below Capacity, so a queue of capacity 5 holds at most 5 items.
-            If _Capacity = -1 Or _q.Count < _Capacity Then
-                Enqueue = True
+            ' below Capacity, so a queue of capacity 5 holds at most 5 items. The count is checked
+            ' under the same lock as the enqueue, so two producers cannot both take the last place.
+            SyncLock _q.SyncRoot
+                If _Capacity = -1 Or _q.Count < _Capacity Then
+                    Enqueue = True
 
-                SyncLock _q.SyncRoot
                     _q.Enqueue(obj)
-                End SyncLock
-            Else
-                ' Over capacity this throws rather than returning False.
-                Throw New Exception("Capacity is curently exceeded - data is not enqueued")
-            End If
+                Else
+                    ' Over capacity this throws rather than returning False.
+                    Throw New Exception("Capacity is curently exceeded - data is not enqueued")
+                End If
+            End SyncLock
         End Function
     End Class
 End Namespace

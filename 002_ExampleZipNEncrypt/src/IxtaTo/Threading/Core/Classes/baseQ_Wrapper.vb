@@ -56,6 +56,7 @@ Namespace IxtaTo.Threading.Core.Classes
         Friend Overridable Function Enqueue(ByVal obj As IisQItem) As Boolean
             SyncLock _q.SyncRoot
                 _q.Enqueue(obj)
+                Enqueue = True
             End SyncLock
         End Function
 

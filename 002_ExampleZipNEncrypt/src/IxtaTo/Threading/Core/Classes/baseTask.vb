@@ -59,7 +59,7 @@ Namespace IxtaTo.Threading.Core.Classes
             Dim objQ As baseQ_Wrapper
 
             If NamedQ <> "" Then
-                If _colQWrappers(NamedQ) IsNot Nothing Then
+                If _colQWrappers.Contains(NamedQ) Then
                     objQ = DirectCast(_colQWrappers(NamedQ), baseQ_Wrapper)
                     objQ.Enqueue(DirectCast(QItem.Clone, IisQItem))
                 End If
@@ -82,36 +82,36 @@ Namespace IxtaTo.Threading.Core.Classes
 
         ''' <summary>
         ''' Does nothing when no control is attached. Invoke is synchronous, so the worker waits
-        ''' until UpdateGui has finished on the control's thread.
+        ''' until UpdateGui has finished on the control's thread. The control is read once under
+        ''' the lock, which is not held while the worker waits, so the GUI thread can use the
+        ''' GuiControl property meanwhile.
         ''' </summary>
         Friend Overridable Sub PerformGuiUpdate(ByVal GUIUpdObj As Object)
             Dim guiUpd As baseTask.GUIUpdate
+            Dim objControl As Control = GuiControl
 
-            If _GuiControl Is Nothing Then
+            If objControl Is Nothing Then
             Else
-                ' This lot ensures that we only ever have
-                ' one thread updating the GUI Control
-                SyncLock objLock
-                    If _GuiControl.InvokeRequired Then
-                        ' This is a multi-threaded call - Marshall the
-                        ' call to the GUI to perform the update otherwise
-                        ' the GUI update will be updated by this thread
+                ' Invoke runs the update on the control's own thread, so
+                ' only that one thread ever updates the GUI Control
+                If objControl.InvokeRequired Then
+                    ' This is a multi-threaded call - Marshall the
+                    ' call to the GUI to perform the update otherwise
+                    ' the GUI update will be updated by this thread
 
-                        ' Set up a callback delegate to be performed in
-                        ' the main thread to avoid threading violations
-                        guiUpd = New baseTask.GUIUpdate(AddressOf UpdateGui)
+                    ' Set up a callback delegate to be performed in
+                    ' the main thread to avoid threading violations
+                    guiUpd = New baseTask.GUIUpdate(AddressOf UpdateGui)
 
-                        ' start the callback delegate running in the 
-                        ' thread of the GuiControl (which is the main
-                        ' thread presumably created by the process
-                        ' initiator.
-                        _GuiControl.Invoke(guiUpd, New Object() {GUIUpdObj})
-                    Else
-                        ' Do the GUI update directly in this thread
-                        UpdateGui(GUIUpdObj)
-                    End If
-                End SyncLock
-                ' **** Release the lock ****
+                    ' start the callback delegate running in the 
+                    ' thread of the GuiControl (which is the main
+                    ' thread presumably created by the process
+                    ' initiator.
+                    objControl.Invoke(guiUpd, New Object() {GUIUpdObj})
+                Else
+                    ' Do the GUI update directly in this thread
+                    UpdateGui(GUIUpdObj)
+                End If
             End If
         End Sub
 
