@@ -172,6 +172,14 @@ Public Class ZipNEncryptInTaskTests
     End Sub
 
     <Fact>
+    Public Sub ShortPhrasesMakeAKeyAndTextKeepsItsCharacters()
+        For Each phrase As String In {"abc", ""}
+            Dim crypt As New clsEncryptDecrypt(phrase)
+            Assert.Equal("Grüße aus Köln", crypt.DecryptTextFromMemory(crypt.EncryptTextToMemory("Grüße aus Köln")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SynchronisedWrapperRefusesAnItemPastItsCapacity()
         Dim q As baseQ_Wrapper = New baseQ_Wrapper("Q").getSynchronisedWrapper(Q_Direction.InBound, Q_Priority.Low, 2)
         q.Enqueue(New dataEncryptionKey("1"))

@@ -94,9 +94,11 @@ Friend Class clsEncryptDecrypt
         Dim sExpanded As String
         Dim psh As String = _Password
 
-        ithChar = 3
+        ' A password shorter than four characters starts from its last character, and an
+        ' empty one is left as it is
+        ithChar = Math.Min(3, Len(psh) - 1)
 
-        While Len(psh) < 24
+        While Len(psh) < 24 And ithChar >= 0
             iAsc = Asc(psh.Chars(ithChar)) Mod 40 + 65
 
             sExpanded = Chr(iAsc)
@@ -124,7 +126,7 @@ Friend Class clsEncryptDecrypt
             cStream = New CryptoStream(mStream, New TripleDESCryptoServiceProvider().CreateEncryptor(_key, _iv), CryptoStreamMode.Write)
             '</Snippet12>
 
-            Dim toEncrypt() As Byte = New ASCIIEncoding().GetBytes(Data)
+            Dim toEncrypt() As Byte = New UTF8Encoding().GetBytes(Data)
 
             ' Write the string to the cryptostream
             cStream.Write(toEncrypt, 0, toEncrypt.Length)
@@ -160,7 +162,7 @@ Friend Class clsEncryptDecrypt
             Dim bytesRead As Integer = cStream.Read(fromEncrypt, 0, fromEncrypt.Length)
 
             ' Convert the byte array back into a string.
-            DecryptTextFromMemory = New ASCIIEncoding().GetString(fromEncrypt, 0, bytesRead)
+            DecryptTextFromMemory = New UTF8Encoding().GetString(fromEncrypt, 0, bytesRead)
         Catch e As CryptographicException
             Console.WriteLine("A Cryptographic error occurred: {0}", e.Message)
             DecryptTextFromMemory = Nothing
@@ -172,19 +174,19 @@ Friend Class clsEncryptDecrypt
     'being usied , true to encrypt , false to decrypt.
     Public Function transform(ByVal isrcFile As String, ByVal itrgFile As String,
     ByVal Encrypt As Boolean) As Boolean
-        Dim srcFile As FileStream
-        Dim trgFile As FileStream
+        Dim srcFile As FileStream = Nothing
+        Dim trgFile As FileStream = Nothing
         Dim cStream As CryptoStream
         Dim ichunk As Integer
         Dim oTransform As ICryptoTransform
         Dim iPercent As Integer
         Dim ArgE As clsEncryptEventArgs = Nothing
         Dim TotalRead As Int64 = 0   'Running total of bytes copied , needed to calculate percentage done
-        'Open files
-        srcFile = New FileStream(isrcFile, FileMode.Open, FileAccess.Read)
-        trgFile = New FileStream(itrgFile, FileMode.Create, FileAccess.Write)
         cStream = Nothing
         Try
+            'Open files
+            srcFile = New FileStream(isrcFile, FileMode.Open, FileAccess.Read)
+            trgFile = New FileStream(itrgFile, FileMode.Create, FileAccess.Write)
             If Encrypt Then
                 oTransform = _DESprovider.CreateEncryptor(_key, _iv)
             Else
@@ -203,7 +205,7 @@ Friend Class clsEncryptDecrypt
                     iPercent = 100
                 End If
                 If iPercent <> _PercentageDone Then
-                    ArgE = New clsEncryptEventArgs(Microsoft.VisualBasic.Int(iPercent Mod 100), CInt(srcFile.Length))
+                    ArgE = New clsEncryptEventArgs(iPercent, srcFile.Length)
                     _PercentageDone = iPercent : OnProgress(ArgE) : ArgE = Nothing
                 End If
                 If (pbytesRead = 0) Then ' reached end of source file.

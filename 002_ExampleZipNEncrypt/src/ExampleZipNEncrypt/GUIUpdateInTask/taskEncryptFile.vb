@@ -105,8 +105,8 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
             MyBase.Finish()
 
             ' On completion REMOVE the handle & delegation from the progress event
-
-            RemoveHandler _Encrypt.Progress, AddressOf ProgressHandlerEncrypt
+            ' (there is none while no key has arrived)
+            If _Encrypt IsNot Nothing Then RemoveHandler _Encrypt.Progress, AddressOf ProgressHandlerEncrypt
         End Sub
 
         ''' <summary>
