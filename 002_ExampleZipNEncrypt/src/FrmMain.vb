@@ -120,9 +120,10 @@ Public Class FrmMain
 
         facThreadUnit.abortAllThreadUnits(True)
 
-        ' Waits for at most 1000 checks with no pause. Finish runs next whether or not every unit
+        ' Waits for at most 1000 checks 10 ms apart. Finish runs next whether or not every unit
         ' has ended.
         Do While facThreadUnit.IsAnyAlive() And (i <= 1000)
+            System.Threading.Thread.Sleep(10)
             i += 1
         Loop
 

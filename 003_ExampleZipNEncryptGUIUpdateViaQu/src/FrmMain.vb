@@ -162,7 +162,8 @@ Public Class FrmMain
 
         'wait for the all of the thread units to release before cleaning up
         Do Until Not facThreadUnit.IsAnyAlive Or cnt > 1000
-            ' The wait is capped at 1000 checks, so it ends even if a unit stays alive.
+            ' The wait is capped at 1000 checks 10 ms apart, so it ends even if a unit stays alive.
+            System.Threading.Thread.Sleep(10)
             cnt += 1
         Loop
 
