@@ -216,9 +216,10 @@ Public Class frmMain
         Cursor.Current = Cursors.WaitCursor
 
         facThreadUnit.abortAllThreadUnits(True)
-        ' Gives up after 1000 checks even if some thread unit is still alive, so Finish always
-        ' runs and the form never hangs here.
+        ' Gives up after 1000 checks 10 ms apart even if some thread unit is still alive, so Finish
+        ' always runs and the form never hangs here.
         Do Until facThreadUnit.IsAnyAlive() = False Or i > 1000
+            System.Threading.Thread.Sleep(10)
             i += 1
         Loop
         facThreadUnit.Finish()
