@@ -115,8 +115,8 @@ Namespace IxtaTo.Threading.Core.Classes
                     _blnEnqueued = True
                     _q.Enqueue(obj)
                 Else
-                    ' A full queue raises here instead of returning False, so a value that is
-                    ' returned is always True.
+                    ' A full queue raises here instead of returning False, so a value that is returned
+                    ' is always True.
                     Throw New Exception("Capacity is curently exceeded - data is not enqueued")
                 End If
             End SyncLock
