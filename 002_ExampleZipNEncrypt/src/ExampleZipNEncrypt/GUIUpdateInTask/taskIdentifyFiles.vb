@@ -113,14 +113,14 @@ Namespace ExampleZipNEncrypt.GUIUpdateInTask
                                 targetContainer = .TargetPath
                             End If
 
-                            ' Agletics of processing files next  
+                            ' Logistics of processing files next  
                             ' Directory component has now been loaded 
                             For Each fileName As System.IO.FileInfo In fileContainer.GetFiles
                                 ' Send to Destination File Transformation Object
                                 ' (Notice Zipped + .Zipped = Encrypt + .Encrypted = Final Encrypted file
-                                Dim ArtistData As New dataFileTransformation(fileName.DirectoryName, fileName.Name, targetContainer, fileName.Name & ".Zipped")
+                                Dim fileTransformation As New dataFileTransformation(fileName.DirectoryName, fileName.Name, targetContainer, fileName.Name & ".Zipped")
                                 ' Send the message to the Zip Name Q 
-                                SendToOutQ(ArtistData, False, "ZipfileQ")
+                                SendToOutQ(fileTransformation, False, "ZipfileQ")
                             Next
                         End With
                     End If
