@@ -105,7 +105,7 @@ Namespace IxtaTo.Threading.Core.Classes
             Dim bWorking As Boolean = True
             Dim bFoundAbortRequest As Boolean = False
             Dim bAbortPlease As Object = False
-            Dim iVal As Integer
+            Dim iTimesToSleepIfNoItemsFound As Integer
 
             Do
                 iqItem = Nothing
@@ -144,7 +144,7 @@ Namespace IxtaTo.Threading.Core.Classes
 
                             ' After any item the idle level is reset to 90, so the next empty pass
                             ' sleeps 1 second.
-                            iVal = 90
+                            iTimesToSleepIfNoItemsFound = 90
                         End If
                     End If
                 Loop While iIndex <= _colInputQHighP.Count
@@ -175,7 +175,7 @@ Namespace IxtaTo.Threading.Core.Classes
                                     ' Only one low priority item per pass, so the high priority
                                     ' queues are checked again before the next one.
                                     iIndex = _colInputQLowP.Count + 1
-                                    iVal = 90
+                                    iTimesToSleepIfNoItemsFound = 90
                                 End If
                             End If
                         End If
@@ -195,11 +195,11 @@ Namespace IxtaTo.Threading.Core.Classes
                     ' Worked numbers: 90 becomes 100, Int(1.0) gives 1 second; each idle pass adds
                     ' 10 up to the 200 cap, 2 seconds. Int truncates, so only 0, 1 or 2 seconds
                     ' occur; from the starting 0, the first nine idle passes sleep 0 ms.
-                    iVal += 10
+                    iTimesToSleepIfNoItemsFound += 10
 
-                    If iVal > 200 Then iVal = 200
+                    If iTimesToSleepIfNoItemsFound > 200 Then iTimesToSleepIfNoItemsFound = 200
 
-                    System.Threading.Thread.Sleep(CInt(1000 * Int((iVal / 100))))
+                    System.Threading.Thread.Sleep(CInt(1000 * Int((iTimesToSleepIfNoItemsFound / 100))))
                 End If
                 ' ****************************************************
             Loop While bAbortPlease <> True
